@@ -1,0 +1,16 @@
+Public Class frmAbout
+
+    Private Sub frmAbout_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Title and version come from assembly info, replacing the designer's fixed title text.
+        lblTitle.Text = My.Application.Info.Title + "   " + My.Application.Info.Version.ToString()
+    End Sub
+
+    Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
+        Try
+            System.Diagnostics.Process.Start("http://www.dorasoft.net")
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+End Class
