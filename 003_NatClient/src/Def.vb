@@ -1,4 +1,9 @@
 Public Module Def
+	''' <summary>
+	''' Set in a package id when the rest of the package is zlib-compressed.
+	''' </summary>
+	Public Const ZipFlag As Integer = &H1000
+
 	Public Enum DeviceTp As Byte
 		VirtualCom = 1
 		RealCom = 2

@@ -228,7 +228,7 @@ Public Class P2PHelper
                     t.Received.Write(t.tmpBuffer, 0, i)
                     t.Received.Position = p
 
-                    ProcessPackage(t)
+                    ProcessPackage(t, AddressOf HandlePackage)
 
                     t.StartReceive(AddressOf PeerRecv)
                 Else
@@ -243,7 +243,11 @@ Public Class P2PHelper
         End Try
     End Sub
 
-    Private Sub ProcessPackage(t As Token)
+    ''' <summary>
+    ''' Takes each whole package out of t.Received and hands its id and content to handle; an
+    ''' incomplete package stays for the next receive. SocketHelper reads the server's packages here too.
+    ''' </summary>
+    Friend Shared Sub ProcessPackage(t As Token, handle As Action(Of Integer, Byte()))
         Dim pl As Integer
         While t.Received.Length - t.Received.Position >= 2
             Dim p As Long = t.Received.Position
@@ -265,23 +269,7 @@ Public Class P2PHelper
                             data = Ziper.ZlibUnZip(data)
                         End If
 
-                        If id = 104 Then
-                            Dim pLen As Integer
-                            Dim payload As Byte() = Nothing
-                            Using ba2 As New ByteArray(data)
-                                pLen = ba2.ReadVarInt()
-                                If pLen >= 0 AndAlso pLen <= data.Length Then
-                                    payload = New Byte(pLen - 1) {}
-                                    ba2.Read(payload, 0, pLen)
-                                End If
-                            End Using
-
-                            If payload IsNot Nothing Then
-                                RaiseEvent P2PReceive(Me, payload)
-                            End If
-                        ElseIf id = 107 Then
-                            LastP2PHeart = Now
-                        End If
+                        handle(id, data)
                     End Using
                 Else
                     t.Received.Position = p
@@ -291,6 +279,26 @@ Public Class P2PHelper
                 Exit While
             End If
         End While
+    End Sub
+
+    Private Sub HandlePackage(id As Integer, data As Byte())
+        If id = 104 Then
+            Dim pLen As Integer
+            Dim payload As Byte() = Nothing
+            Using ba2 As New ByteArray(data)
+                pLen = ba2.ReadVarInt()
+                If pLen >= 0 AndAlso pLen <= data.Length Then
+                    payload = New Byte(pLen - 1) {}
+                    ba2.Read(payload, 0, pLen)
+                End If
+            End Using
+
+            If payload IsNot Nothing Then
+                RaiseEvent P2PReceive(Me, payload)
+            End If
+        ElseIf id = 107 Then
+            LastP2PHeart = Now
+        End If
     End Sub
 
     Private Sub OnP2PConnectChanged(v As Def.P2PState)
@@ -312,7 +320,7 @@ Public Class P2PHelper
         End If
     End Sub
 
-    Private Sub HeartTimeTick()
+    Private Sub HeartTimeTick(state As Object)
         Try
             If P2PConnected Then
                 If DateDiff(DateInterval.Second, LastP2PHeart, Now) > 60 Then

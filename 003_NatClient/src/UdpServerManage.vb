@@ -82,7 +82,7 @@ Public Class UdpServerManage
                     For Each item As EndPoint In ClientDic.Values
                         Try
                             If remote.BufLength > 0 Then
-                                NS.Sock.SendTo(buf, remote.BufIndex, remote.BufLength, SocketFlags.None, item)
+                                NS.Sock.SendTo(remote.Buf, remote.BufIndex, remote.BufLength, SocketFlags.None, item)
                             End If
                         Catch ex As Exception
                         End Try
@@ -92,7 +92,7 @@ Public Class UdpServerManage
                     If ClientDic.TryGetValue(remote.SessionId, EP) Then
                         Try
                             If remote.BufLength > 0 Then
-                                NS.Sock.SendTo(buf, remote.BufIndex, remote.BufLength, SocketFlags.None, EP)
+                                NS.Sock.SendTo(remote.Buf, remote.BufIndex, remote.BufLength, SocketFlags.None, EP)
                             End If
                         Catch ex As Exception
                         End Try
