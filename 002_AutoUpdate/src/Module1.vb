@@ -124,7 +124,7 @@ Module Module1
 
             Do
                 Try
-                    My.Computer.FileSystem.MoveFile(ti, ti.Replace("\update\", "\"), True)
+                    My.Computer.FileSystem.MoveFile(ti, ti.Replace("/", "\").Replace("\update\", "\"), True)
                     err = 0
                 Catch ex As Exception
                     System.Threading.Thread.Sleep(500)
@@ -145,7 +145,7 @@ Module Module1
             err = 0
             Do
                 Try
-                    My.Computer.FileSystem.MoveDirectory(ti, ti.Replace("\update\", "\"), True)
+                    My.Computer.FileSystem.MoveDirectory(ti, ti.Replace("/", "\").Replace("\update\", "\"), True)
                 Catch ex As Exception
                     System.Threading.Thread.Sleep(500)
                     err += 1

@@ -14,6 +14,13 @@ Namespace My
 
         Const SectionName As String = "userSettings/NatClient.My.MySettings"
 
+        ''' <summary>
+        ''' The program's own config file (under a test run, the test's).
+        ''' </summary>
+        Private Shared Function OpenConfig() As Configuration
+            Return ConfigurationManager.OpenMappedExeConfiguration(New ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}, ConfigurationUserLevel.None)
+        End Function
+
         Public Overrides Property ApplicationName As String = "NatClient"
 
         Public Overrides Sub Initialize(name As String, config As Specialized.NameValueCollection)
@@ -21,7 +28,7 @@ Namespace My
         End Sub
 
         Public Overrides Function GetPropertyValues(context As SettingsContext, collection As SettingsPropertyCollection) As SettingsPropertyValueCollection
-            Dim section = TryCast(ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).GetSection(SectionName), ClientSettingsSection)
+            Dim section = TryCast(OpenConfig().GetSection(SectionName), ClientSettingsSection)
             Dim values As New SettingsPropertyValueCollection()
             For Each p As SettingsProperty In collection
                 Dim v As New SettingsPropertyValue(p)
@@ -34,7 +41,7 @@ Namespace My
         End Function
 
         Public Overrides Sub SetPropertyValues(context As SettingsContext, collection As SettingsPropertyValueCollection)
-            Dim cfg = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
+            Dim cfg = OpenConfig()
             Dim section = TryCast(cfg.GetSection(SectionName), ClientSettingsSection)
             If section Is Nothing Then Return
             For Each v As SettingsPropertyValue In collection
