@@ -98,14 +98,18 @@ Public Class ServerTests
     Public Sub ReconnectsAfterTheServerComesBack()
         Dim sock As New SocketHelper()
         Dim states As New BlockingCollection(Of Boolean)
+        Dim logins As New BlockingCollection(Of String)
         AddHandler sock.ConnectedChange, Sub(s, e) states.Add(e)
+        AddHandler sock.LoggedIn, Sub(s, e) logins.Add(sock.MyID)
         sock.Start()
-        Dim st As Boolean
+        Dim st As Boolean, id As String = Nothing
         Assert.True(states.TryTake(st, 10000) AndAlso st)
+        Assert.True(logins.TryTake(id, 10000))
         Srv.Stop()
         Assert.True(states.TryTake(st, 10000), "no drop")
         Assert.False(st)
         Srv.Start(NatServer.Server.DefaultPort)
         Assert.True(states.TryTake(st, 15000) AndAlso st, "no reconnect")
+        Assert.True(logins.TryTake(id, 10000))
     End Sub
 End Class
