@@ -38,6 +38,17 @@ Public Class UIForm
     End Sub
 
     ''' <summary>
+    ''' Mono paints a tool strip with a Transparent BackColor black: such a strip is given the form's colour.
+    ''' </summary>
+    Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+        MyBase.OnControlAdded(e)
+        Dim ts = TryCast(e.Control, ToolStrip)
+        If ts Is Nothing OrElse ts.BackColor <> Color.Transparent Then Return
+        ts.BackColor = BackColor
+        AddHandler BackColorChanged, Sub() ts.BackColor = BackColor
+    End Sub
+
+    ''' <summary>
     ''' Kept but not applied: the designer files place every control in pixels for their own
     ''' font, which this machine may not have, so nothing is rescaled.
     ''' </summary>
