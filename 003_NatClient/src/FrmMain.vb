@@ -328,7 +328,6 @@ Partial Public Class FrmMain
         End If
         btnConnect.Enabled = False
         P2Phlp.ForwardId = 0
-        tslRemoteState.Text = "正在连接远程..."
         Sock.ServerSockSend(Common.PackageHelper.Package(102, txtRemoteID.Text.Trim(), txtRemotePass.Text.Trim()))
     End Sub
 
