@@ -18,49 +18,6 @@ Public Class ServerTests
         Srv.Stop()
     End Sub
 
-    ''' <summary>
-    ''' A bare client of the server's protocol: logs in and returns each package it gets.
-    ''' </summary>
-    Private Class RawPeer
-        Implements IDisposable
-        ReadOnly Client As New TcpClient("127.0.0.1", NatServer.Server.DefaultPort)
-        Public Id, Pass As String
-
-        Sub New()
-            Send(PackageHelper.Package(101))
-            Dim ba = Take(101)
-            Id = ba.ReadString()
-            Pass = ba.ReadString()
-        End Sub
-
-        Sub Send(data As Byte())
-            Client.GetStream().Write(data, 0, data.Length)
-        End Sub
-
-        Function Take(id As Integer) As ByteArray
-            Client.ReceiveTimeout = 5000
-            Dim s = Client.GetStream()
-            Dim len = 0, shift = 0, b As Integer
-            Do
-                b = s.ReadByte()
-                len = len Or ((b And &H7F) << shift)
-                shift += 7
-            Loop While (b And &H80) <> 0
-            Dim body = New Byte(len - 1) {}
-            Dim got = 0
-            While got < len
-                got += s.Read(body, got, len - got)
-            End While
-            Dim ba As New ByteArray(body)
-            Assert.Equal(id, ba.ReadVarInt())
-            Return ba
-        End Function
-
-        Sub Dispose() Implements IDisposable.Dispose
-            Client.Close()
-        End Sub
-    End Class
-
     <Fact>
     Public Sub LogInThenRefreshThePassword()
         Dim sock As New SocketHelper()
