@@ -47,7 +47,7 @@ Module Module1
                 Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "正在终止软件运行", ToolTipIcon.Info)
             End If
             For Each p As Process In Process.GetProcesses()
-                If KillName.IndexOf(p.ProcessName) > -1 Then
+                If KillName.IndexOf(p.ProcessName) > -1 OrElse (KillName <> "" AndAlso RunsExe(p, KillName)) Then
                     Try
                         '如果进程名字存在，那么就开始杀掉进程
                         p.Kill()
@@ -98,6 +98,18 @@ Module Module1
 
     End Sub
 
+
+    ''' <summary>
+    ''' Under Mono every program runs as mono-sgen: its exe stands in its command line.
+    ''' </summary>
+    Private Function RunsExe(p As Process, name As String) As Boolean
+        Dim cmd As String = "/proc/" & p.Id & "/cmdline"
+        Try
+            Return File.Exists(cmd) AndAlso File.ReadAllText(cmd).Split(ChrW(0)).Any(Function(a) Path.GetFileName(a) = name & ".exe")
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     Public Function CopyFile() As Boolean
         Dim diec As String = My.Application.Info.DirectoryPath
