@@ -38,12 +38,16 @@ Public Class UIForm
     End Sub
 
     ''' <summary>
-    ''' Mono paints a tool strip with a Transparent BackColor black: such a strip is given the form's colour.
+    ''' Mono's menu font is 11 pt, where Windows' is 9 pt, and Mono paints a tool strip with a
+    ''' Transparent BackColor black: the strips take 9 pt, so that their texts fit as on Windows, and
+    ''' such a strip is given the form's colour.
     ''' </summary>
     Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
         MyBase.OnControlAdded(e)
         Dim ts = TryCast(e.Control, ToolStrip)
-        If ts Is Nothing OrElse ts.BackColor <> Color.Transparent Then Return
+        If ts Is Nothing Then Return
+        ts.Font = New Font(ts.Font.FontFamily, 9.0!)
+        If ts.BackColor <> Color.Transparent Then Return
         ts.BackColor = BackColor
         AddHandler BackColorChanged, Sub() ts.BackColor = BackColor
     End Sub
