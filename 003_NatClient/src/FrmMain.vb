@@ -305,6 +305,7 @@ Partial Public Class FrmMain
                 BeginInvoke(Sub()
                                 tslRemoteState.Text = "已连接远程(中转)"
                                 btnConnect.Enabled = False
+                                KeepRemoteID()
                             End Sub)
             Case 112
                 Dim data = New Byte(ba.ReadVarInt() - 1) {}
@@ -342,7 +343,7 @@ Partial Public Class FrmMain
                             Case Def.P2PState.Connected
                                 tslRemoteState.Text = "已连接远程(P2P)"
                                 btnConnect.Enabled = False
-                                If P2Phlp.IsPrimary AndAlso Not txtRemoteID.Items.Contains(txtRemoteID.Text.Trim()) Then txtRemoteID.Items.Add(txtRemoteID.Text.Trim())
+                                KeepRemoteID()
                             Case Def.P2PState.DisConnected
                                 tslRemoteState.Text = "远程已断开"
                                 btnConnect.Enabled = True
@@ -351,6 +352,13 @@ Partial Public Class FrmMain
                                 btnConnect.Enabled = True
                         End Select
                     End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The side that asked keeps the ID it connected to in txtRemoteID's list.
+    ''' </summary>
+    Private Sub KeepRemoteID()
+        If P2Phlp.IsPrimary AndAlso Not txtRemoteID.Items.Contains(txtRemoteID.Text.Trim()) Then txtRemoteID.Items.Add(txtRemoteID.Text.Trim())
     End Sub
 
     Private Sub btnKefu_Click(sender As Object, e As EventArgs) Handles btnKefu.Click

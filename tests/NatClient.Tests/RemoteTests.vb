@@ -120,6 +120,7 @@ Public Class RemoteTests
                                            End Function, 5000), "the window does not listen for P2P")
             Using p2p
                 Assert.True(SpinWait.SpinUntil(Function() RemoteState() = "已连接远程(P2P)", 5000))
+                Assert.True(C.UI(Function() C.Form.txtRemoteID.Items.Contains(b.Id)))
                 Using app As New TcpClient("127.0.0.1", C.Port)
                     Write(app, Encoding.ASCII.GetBytes("hi"))
                     Dim got = Forwarded(RawPeer.Take(p2p, 104))
@@ -146,6 +147,7 @@ Public Class RemoteTests
             b.Send(PackageHelper.Package(103, apply.ReadVarInt()))
             Assert.True(b.Take(109).ReadVarInt() > 0)
             Assert.True(SpinWait.SpinUntil(Function() RemoteState() = "已连接远程(中转)", 5000))
+            Assert.True(C.UI(Function() C.Form.txtRemoteID.Items.Contains(b.Id)))
             Using app As New TcpClient("127.0.0.1", C.Port)
                 Write(app, Encoding.ASCII.GetBytes("hi"))
                 Dim got = Forwarded(b.Take(112))
