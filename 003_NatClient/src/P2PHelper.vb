@@ -222,13 +222,7 @@ Public Class P2PHelper
 
                 If (i > 0) Then
 
-                    Dim p As Long = t.Received.Position
-
-                    t.Received.Position = t.Received.Length
-                    t.Received.Write(t.tmpBuffer, 0, i)
-                    t.Received.Position = p
-
-                    ProcessPackage(t, AddressOf HandlePackage)
+                    ProcessPackage(t, i, AddressOf HandlePackage)
 
                     t.StartReceive(AddressOf PeerRecv)
                 Else
@@ -244,10 +238,16 @@ Public Class P2PHelper
     End Sub
 
     ''' <summary>
-    ''' Takes each whole package out of t.Received and hands its id and content to handle; an
-    ''' incomplete package stays for the next receive. SocketHelper reads the server's packages here too.
+    ''' Adds the count bytes just received in t.tmpBuffer to t.Received, then takes each whole
+    ''' package out of it and hands its id and content to handle; an incomplete package stays for
+    ''' the next receive. SocketHelper reads the server's packages here too.
     ''' </summary>
-    Friend Shared Sub ProcessPackage(t As Token, handle As Action(Of Integer, Byte()))
+    Friend Shared Sub ProcessPackage(t As Token, count As Integer, handle As Action(Of Integer, Byte()))
+        Dim start As Long = t.Received.Position
+        t.Received.Position = t.Received.Length
+        t.Received.Write(t.tmpBuffer, 0, count)
+        t.Received.Position = start
+
         Dim pl As Integer
         While t.Received.Length - t.Received.Position >= 2
             Dim p As Long = t.Received.Position

@@ -91,15 +91,11 @@ Public Class SocketHelper
         Try
             Dim i = t.Socket.EndReceive(ia)
             If i > 0 Then
-                Dim p As Long = t.Received.Position
-                t.Received.Position = t.Received.Length
-                t.Received.Write(t.tmpBuffer, 0, i)
-                t.Received.Position = p
-                P2PHelper.ProcessPackage(t, Sub(id, data)
-                                                Using ba As New ByteArray(data)
-                                                    Dispatch(t, id, ba)
-                                                End Using
-                                            End Sub)
+                P2PHelper.ProcessPackage(t, i, Sub(id, data)
+                                                   Using ba As New ByteArray(data)
+                                                       Dispatch(t, id, ba)
+                                                   End Using
+                                               End Sub)
                 t.StartReceive(AddressOf Recv)
                 Return
             End If

@@ -4,11 +4,12 @@ Imports Common
 Imports Model
 
 Public Class FramingTests
-    Private Shared Sub Append(t As Token, data As Byte())
-        Dim p = t.Received.Position
-        t.Received.Position = t.Received.Length
-        t.Received.Write(data, 0, data.Length)
-        t.Received.Position = p
+    ''' <summary>
+    ''' data arrives in t's receive buffer, as from the socket, and is processed.
+    ''' </summary>
+    Private Shared Sub Receive(t As Token, data As Byte(), handle As Action(Of Integer, Byte()))
+        Buffer.BlockCopy(data, 0, t.tmpBuffer, 0, data.Length)
+        NatClient.P2PHelper.ProcessPackage(t, data.Length, handle)
     End Sub
 
     <Fact>
@@ -21,11 +22,9 @@ Public Class FramingTests
                          End Using
                      End Sub
         Dim third = PackageHelper.Package(3, "三")
-        Append(t, PackageHelper.Package(1, "a").Concat(PackageHelper.Package(2, "b")).Concat(third.Take(3)).ToArray())
-        NatClient.P2PHelper.ProcessPackage(t, handle)
+        Receive(t, PackageHelper.Package(1, "a").Concat(PackageHelper.Package(2, "b")).Concat(third.Take(3)).ToArray(), handle)
         Assert.Equal({"1:a", "2:b"}, got)
-        Append(t, third.Skip(3).ToArray())
-        NatClient.P2PHelper.ProcessPackage(t, handle)
+        Receive(t, third.Skip(3).ToArray(), handle)
         Assert.Equal({"1:a", "2:b", "3:三"}, got)
         Assert.Equal(0L, t.Received.Length)
     End Sub
@@ -46,12 +45,11 @@ Public Class FramingTests
         pkg.WriteVarInt(CInt(body.Length))
         pkg.Write(body.ToArray(), 0, CInt(body.Length))
         Dim t As New Token()
-        Append(t, pkg.ToArray())
         Dim gotId As Integer, gotData As Byte() = Nothing
-        NatClient.P2PHelper.ProcessPackage(t, Sub(id, data)
-                                                  gotId = id
-                                                  gotData = data
-                                              End Sub)
+        Receive(t, pkg.ToArray(), Sub(id, data)
+                                      gotId = id
+                                      gotData = data
+                                  End Sub)
         Assert.Equal(104, gotId)
         Assert.Equal(plain, gotData)
     End Sub
