@@ -93,7 +93,9 @@ Public Class RemoteTests
         Dim buf = New Byte(count - 1) {}
         Dim got = 0
         While got < count
-            got += app.GetStream().Read(buf, got, count - got)
+            Dim n = app.GetStream().Read(buf, got, count - got)
+            If n = 0 Then Throw New IO.EndOfStreamException()
+            got += n
         End While
         Return Encoding.ASCII.GetString(buf)
     End Function
