@@ -152,7 +152,7 @@ Public Class AutoUpdateHelper
                             Dim purl = subPath & itemName
                             purl = purl.Replace("\", "/")
                             '开始下载
-                            Me.DownloadFile(Me.Url & purl & "?t=" & Rnd(), DownDirectory & itemName)
+                            If Not Me.DownloadFile(Me.Url & purl & "?t=" & Rnd(), DownDirectory & itemName) Then Return False
                             System.Threading.Thread.Sleep(500)
                             If Not String.IsNullOrEmpty(xmlMd5) Then
                                 tmr = False
@@ -166,6 +166,7 @@ Public Class AutoUpdateHelper
                                 '文件校验不符合
                                 If Not tmr Then
                                     My.Computer.FileSystem.DeleteFile(DownDirectory & itemName)
+                                    Return False
                                 End If
                             Else
                                 tmr = True
@@ -266,14 +267,14 @@ Public Class AutoUpdateHelper
             bResult = True
         End If
         Call API.CloseHandle(hFileRead)
-        Return False
+        Return bResult
     End Function
 
     Private Function DownloadFile(url As String, fn As String) As Boolean
         Try
             Dim address As New Uri(url)
             Dim req As HttpWebRequest = WebRequest.Create(address)
-            req.AddRange(0, 10000000)
+            req.AddRange(0)
             Using input As Stream = req.GetResponse().GetResponseStream()
                 Using fs As FileStream = System.IO.File.Create(fn)
                     Dim bytes As Byte() = New Byte(8192 - 1) {}

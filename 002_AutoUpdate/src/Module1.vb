@@ -47,7 +47,7 @@ Module Module1
                 Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "正在终止软件运行", ToolTipIcon.Info)
             End If
             For Each p As Process In Process.GetProcesses()
-                If KillName.IndexOf(p.ProcessName) > -1 OrElse (KillName <> "" AndAlso RunsExe(p, KillName)) Then
+                If kills.Contains(p.ProcessName) OrElse kills.Any(Function(k) k <> "" AndAlso RunsExe(p, k)) Then
                     Try
                         '如果进程名字存在，那么就开始杀掉进程
                         p.Kill()
@@ -158,6 +158,7 @@ Module Module1
             Do
                 Try
                     My.Computer.FileSystem.MoveDirectory(ti, ti.Replace("/", "\").Replace("\update\", "\"), True)
+                    err = 0
                 Catch ex As Exception
                     System.Threading.Thread.Sleep(500)
                     err += 1

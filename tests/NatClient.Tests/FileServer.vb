@@ -2,7 +2,8 @@ Imports System.Collections.Concurrent
 Imports System.IO
 
 ''' <summary>
-''' Serves the files of a folder over HTTP on loopback and notes each path asked for.
+''' Serves the files of a folder over HTTP on loopback, a byte range where one is asked, and notes
+''' each path asked for.
 ''' </summary>
 Friend Class FileServer
     Implements IDisposable
@@ -29,6 +30,14 @@ Friend Class FileServer
                 Dim fn = Path.Combine(Root, name)
                 If File.Exists(fn) Then
                     Dim data = File.ReadAllBytes(fn)
+                    ' A range "bytes=from-to" gets those bytes alone, as a web server sends them.
+                    Dim range = Text.RegularExpressions.Regex.Match(If(ctx.Request.Headers("Range"), ""), "^bytes=(\d+)-(\d+)$")
+                    If range.Success Then
+                        Dim first = CInt(range.Groups(1).Value), last = Math.Min(CInt(range.Groups(2).Value), data.Length - 1)
+                        ctx.Response.StatusCode = 206
+                        ctx.Response.AddHeader("Content-Range", $"bytes {first}-{last}/{data.Length}")
+                        data = data.Skip(first).Take(last - first + 1).ToArray()
+                    End If
                     ctx.Response.OutputStream.Write(data, 0, data.Length)
                 Else
                     ctx.Response.StatusCode = 404
