@@ -79,6 +79,7 @@ Public Class NativeSocket : Implements IDisposable
         ' Only the caller that moves the flag from 0 to 1 starts a connect. Calls made while a
         ' connect is pending do nothing.
         If Threading.Interlocked.CompareExchange(connecting, 1, 0) = 0 Then
+            Me.Close()
             Me._sock = New Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Tcp)
             _sock.BeginConnect(remote, AddressOf TcpConnectCallBack, Me)
         End If

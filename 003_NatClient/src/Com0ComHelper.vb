@@ -14,14 +14,14 @@ Public Class Com0ComHelper
                 '尝试添加新虚拟串口
                 Dim name = GetUsedName()
                 Dim portNum As Integer = 1
-                ' When no COM name is busy, no install command is run on that pass.
+                ' When no COM name is busy, the new pair is COM1 and COM2.
                 If name IsNot Nothing AndAlso name.Length > 0 Then
                     ' This takes the number after "COM" in the last busy name. For example, "COM7"
                     ' gives 8, so the new pair is COM8 and COM9.
                     portNum = Val(name(name.Length - 1).Substring(3)) + 1
-                    ExecuteCommand(String.Format("install PortName=COM{0} PortName=COM{1}", portNum, portNum + 1))
-                    System.Threading.Thread.Sleep(1000)
                 End If
+                ExecuteCommand(String.Format("install PortName=COM{0} PortName=COM{1}", portNum, portNum + 1))
+                System.Threading.Thread.Sleep(1000)
             Else
                 Exit For
             End If

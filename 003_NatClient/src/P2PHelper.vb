@@ -109,11 +109,11 @@ Public Class P2PHelper
 
     Public Sub ParseHold(T As Token, ba As ByteArray)
         For i As Integer = 0 To 30
+            If P2PConnected Then Exit Sub
             FM.BeginInvoke(Sub()
                                FM.tslRemoteState.Text = "尝试P2P连接2..."
                            End Sub)
             If ConnectRemote(RemoteIP, RemotePort) Then
-                OnP2PConnectChanged(Def.P2PState.Connected)
                 Exit Sub
             Else
                 RemotePort += 1

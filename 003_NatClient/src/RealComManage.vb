@@ -16,12 +16,12 @@ Public Class RealComManage
     '发送,改为同步
     Friend Sub Send(remote As RemoteInfo)
         ' Synchronous write. Any exception, including one from a port that was never opened, is
-        ' discarded, so the caller gets no failure signal.
+        ' logged; the caller gets no failure signal.
         Try
             comPort.Write(remote.Buf, remote.BufIndex, remote.BufLength)
 
         Catch ex As Exception
-
+            Log.Error(ex.ToString)
         End Try
     End Sub
 

@@ -32,7 +32,7 @@ Public Class UdpServerManage
             RaiseEvent Output(Me, $"Udp Server 正在监听中[127.0.0.1:{CType(NS.Sock.LocalEndPoint, IPEndPoint).Port}]{vbCrLf} 已连接客户端:{ClientDic.Count}")
             Return True
         Catch ex As Exception
-
+            RaiseEvent Output(Me, "Udp Server 监听失败:" & ex.Message)
         End Try
         Return False
     End Function

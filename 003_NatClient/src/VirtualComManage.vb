@@ -106,11 +106,11 @@ Public Class VirtualComManage
     '发送,改为同步
     Friend Sub Send(remote As RemoteInfo)
         Try
-            ' Write failures are discarded. The caller gets no signal.
+            ' A write that fails is logged. The caller gets no signal.
             comPort.Write(remote.Buf, remote.BufIndex, remote.BufLength)
 
         Catch ex As Exception
-
+            Log.Error(ex.ToString)
         End Try
     End Sub
 End Class

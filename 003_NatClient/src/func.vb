@@ -16,6 +16,7 @@ Public Class func
         myProcess.StartInfo.RedirectStandardError = True
         myProcess.StartInfo.CreateNoWindow = False
         myProcess.Start()
+        myProcess.BeginErrorReadLine()
         myProcess.StandardInput.WriteLine(cmd)
         myProcess.WaitForExit()
         myProcess.Close()

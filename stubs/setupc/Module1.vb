@@ -17,7 +17,7 @@ Module Module1
                     Console.WriteLine("       CNCB{0} PortName={1}", p(0), p(2))
                 Next
             Case "busynames"
-                For Each n In SerialPort.GetPortNames().Concat(pairs.SelectMany(Function(p) {p(1), p(2)}))
+                For Each n In SerialPort.GetPortNames().Concat(pairs.SelectMany(Function(p) {p(1), p(2)})).Where(Function(p) p Like If(args.Length > 1, args(1), "*"))
                     Console.WriteLine(n)
                 Next
             Case "install"

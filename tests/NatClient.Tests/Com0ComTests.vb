@@ -4,8 +4,11 @@ Imports NatClient
 ''' Com0ComHelper through the setupc stand-in that the build puts in com\x64 and com\x86.
 ''' </summary>
 Public Class Com0ComTests
+    ''' <summary>
+    ''' With no COM name busy (no pair, and no COM port here), the pair added is COM1 and COM2.
+    ''' </summary>
     <Fact>
-    Public Sub AddsAPairAfterTheLastBusyNameAndRemovesAll()
+    Public Sub AddsAPairWhenNoneIsThereAndRemovesAll()
         ' Com0ComHelper looks beside the program that runs, here the test host: the build's com
         ' folder is lent to it for the test.
         Dim lent = IO.Path.Combine(Windows.Forms.Application.StartupPath, "com")
@@ -23,8 +26,7 @@ Public Class Com0ComTests
         Com0ComHelper.RemoveAll()
         Dim pair = Com0ComHelper.CheckAddPair()
         Assert.NotNull(pair)
-        Assert.Matches("^COM\d+$", pair.PortA)
-        Assert.Equal("COM" & (Val(pair.PortA.Substring(3)) + 1), pair.PortB)
+        Assert.Equal({"COM1", "COM2"}, {pair.PortA, pair.PortB})
         Assert.Equal(pair.GroupId, Com0ComHelper.CheckAddPair().GroupId)
         Assert.True(Com0ComHelper.RemoveAll())
         Assert.Equal(pair.PortA, Com0ComHelper.CheckAddPair().PortA)

@@ -111,6 +111,7 @@ Public Class RemoteTests
             Dim apply = b.Take(105)
             Dim ip = apply.ReadString()
             Dim port = apply.ReadVarInt()
+            Dim uuid = apply.ReadVarInt()
             Dim p2p As TcpClient = Nothing
             Assert.True(SpinWait.SpinUntil(Function()
                                                Try
@@ -123,6 +124,9 @@ Public Class RemoteTests
             Using p2p
                 Assert.True(SpinWait.SpinUntil(Function() RemoteState() = "已连接远程(P2P)", 5000))
                 Assert.True(C.UI(Function() C.Form.txtRemoteID.Items.Contains(b.Id)))
+                ' The other side had not seen it: the server's "try again" (106) leaves it up.
+                b.Send(PackageHelper.Package(103, uuid))
+                Assert.False(SpinWait.SpinUntil(Function() RemoteState() <> "已连接远程(P2P)", 1000))
                 Using app As New TcpClient("127.0.0.1", C.Port)
                     Write(app, Encoding.ASCII.GetBytes("hi"))
                     Dim got = Forwarded(RawPeer.Take(p2p, 104))
