@@ -1,6 +1,7 @@
 ' Stand-in for com0com's setupc.exe (the virtual serial-port driver's setup tool, which can't be
-' had here). It answers only the commands that Com0ComHelper runs: list, busynames,
-' install PortName=COMa PortName=COMb and remove N. Its pairs are kept in pairs.txt beside it
+' had here). It answers only the commands that Com0ComHelper runs: list, busynames PATTERN (the
+' pairs' names and this machine's serial ports that fit it), install PortName=COMa PortName=COMb and
+' remove N. Its pairs are kept in pairs.txt beside it
 ' ("N COMa COMb" a line); no driver is installed, so no port of a pair can be opened.
 Imports System.IO
 Imports System.IO.Ports
