@@ -87,10 +87,8 @@ Public Class NativeSocket : Implements IDisposable
 
     Private Sub TcpConnectCallBack(ia As IAsyncResult)
         Try
-            ' obj is this same instance, passed as state by Connect.
-            Dim obj = DirectCast(ia.AsyncState, NativeSocket)
-            obj.Sock.EndConnect(ia)
-            If obj.Sock.Connected Then
+            Sock.EndConnect(ia)
+            If Sock.Connected Then
                 RaiseEvent ConnectStateChange(Me, True)
                 ' Data queued in Cache goes out in one Send before receiving starts. It is cleared
                 ' only if that Send succeeds.
@@ -125,13 +123,11 @@ Public Class NativeSocket : Implements IDisposable
     Private Sub UdpReadCallBack(ia As IAsyncResult)
         Try
             Dim remote As Net.EndPoint = New Net.IPEndPoint(Net.IPAddress.Any, 0)
-            Dim obj = DirectCast(ia.AsyncState, NativeSocket)
             ' Fills remote with the datagram's sender, which is passed on to Receive handlers.
             Dim read = Sock.EndReceiveFrom(ia, remote)
             ' A zero-length datagram is reported as a disconnect and ends the receive loop.
             If read > 0 Then
-                ' Copied out because Buf is reused by the next receive. For example, read = 100
-                ' gives a 100-byte array.
+                ' Copied out because Buf is reused by the next receive.
                 Dim content = New Byte(read - 1) {}
                 Buffer.BlockCopy(Buf, 0, content, 0, content.Length)
                 Try
@@ -157,20 +153,18 @@ Public Class NativeSocket : Implements IDisposable
     End Sub
 
     Sub StartTcpReceive()
-        ' Length matches the 8192-byte Buf.
-        Sock.BeginReceive(Buf, 0, 4096 * 2, Net.Sockets.SocketFlags.None, AddressOf TcpReadCallBack, Me)
+        Sock.BeginReceive(Buf, 0, Buf.Length, Net.Sockets.SocketFlags.None, AddressOf TcpReadCallBack, Me)
     End Sub
 
     Private Sub TcpReadCallBack(ia As IAsyncResult)
         Try
-            Dim obj = DirectCast(ia.AsyncState, NativeSocket)
-            Dim read = obj.Sock.EndReceive(ia)
+            Dim read = Sock.EndReceive(ia)
             ' Zero bytes means the peer closed the connection.
             If read > 0 Then
                 Dim content = New Byte(read - 1) {}
-                Buffer.BlockCopy(obj.Buf, 0, content, 0, content.Length)
+                Buffer.BlockCopy(Buf, 0, content, 0, content.Length)
                 Try
-                    RaiseEvent Receive(obj, content, Nothing)
+                    RaiseEvent Receive(Me, content, Nothing)
                 Catch ex As Exception
 
                 End Try '放置处理程序结果的异常导致连接中断

@@ -41,7 +41,7 @@ Public Class Token : Implements IDisposable
 
                 ' The Token is the async state, so cb can recover it. If the socket is not
                 ' connected, or the call throws, cb is never invoked.
-                Socket.BeginReceive(tmpBuffer, 0, 4096 * 2, SocketFlags.None, cb, Me)
+                Socket.BeginReceive(tmpBuffer, 0, tmpBuffer.Length, SocketFlags.None, cb, Me)
             End If
         Catch ex As Exception
 
