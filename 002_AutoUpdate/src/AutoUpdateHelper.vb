@@ -63,7 +63,7 @@ Public Class AutoUpdateHelper
 
     Private Function check(filename As String) As Boolean
         Dim doc As New XmlDocument()
-        Dim tmr As Boolean
+        Dim verified As Boolean
         Dim bUpdate As Boolean = False
         Dim updateTip As String = String.Empty
 
@@ -85,7 +85,6 @@ Public Class AutoUpdateHelper
                 Return False
             End Try
 
-            Dim wc As New WebClient()
             Dim xnl As XmlElement
             xnl = doc.Item("UPDATE")
 
@@ -99,7 +98,6 @@ Public Class AutoUpdateHelper
                         Dim Ver As FileVersionInfo = Nothing
                         Dim itemName As String = xe.InnerText
                         Dim strver As String = xe.GetAttribute("ver")
-                        Dim szver() As String = Split(strver, ".")
                         Dim subPath As String = xe.GetAttribute("path")
                         Dim xmlMd5 As String = xe.GetAttribute("md5")
                         Dim fn As String = My.Application.Info.DirectoryPath & subPath & itemName
@@ -155,21 +153,21 @@ Public Class AutoUpdateHelper
                             If Not Me.DownloadFile(Me.Url & purl & "?t=" & Rnd(), DownDirectory & itemName) Then Return False
                             System.Threading.Thread.Sleep(500)
                             If Not String.IsNullOrEmpty(xmlMd5) Then
-                                tmr = False
+                                verified = False
                                 Dim xmd5 As String = Me.getMd5Hash(DownDirectory & itemName)
                                 If Not String.IsNullOrEmpty(xmd5) Then
                                     If xmd5 = xmlMd5 Then
-                                        tmr = True
+                                        verified = True
                                     End If
                                 End If
 
                                 '文件校验不符合
-                                If Not tmr Then
+                                If Not verified Then
                                     My.Computer.FileSystem.DeleteFile(DownDirectory & itemName)
                                     Return False
                                 End If
                             Else
-                                tmr = True
+                                verified = True
                             End If
 
                             If Path.GetExtension(DownDirectory & itemName).ToLower = ".exe" OrElse Path.GetExtension(DownDirectory & itemName).ToLower = ".dll" Then
@@ -187,11 +185,11 @@ Public Class AutoUpdateHelper
             Next
 
         Catch ex As Exception
-            tmr = False
+            verified = False
             Return False
         End Try
 
-        If tmr Then
+        If verified Then
             bUpdate = Not Module1.CopyFile()
             If bUpdate Then
                 If Me.OwnTip Then
@@ -221,17 +219,17 @@ Public Class AutoUpdateHelper
 
     Private Sub CloseForm(NeedReStart As Boolean)
         Try
-            Dim StarInfo As New ProcessStartInfo()
-            StarInfo.FileName = My.Application.Info.DirectoryPath & "\autoupdate.exe"
+            Dim StartInfo As New ProcessStartInfo()
+            StartInfo.FileName = My.Application.Info.DirectoryPath & "\autoupdate.exe"
 
 
             If NeedReStart Then
                 '如果需要重新启动
-                StarInfo.Arguments = "-r " + Reflection.Assembly.GetEntryAssembly.GetName.Name
-                Process.Start(StarInfo)
+                StartInfo.Arguments = "-r " + Reflection.Assembly.GetEntryAssembly.GetName.Name
+                Process.Start(StartInfo)
                 Application.Exit()
             Else
-                Process.Start(StarInfo)
+                Process.Start(StartInfo)
             End If
 
         Catch ex As Exception
@@ -240,7 +238,6 @@ Public Class AutoUpdateHelper
     End Sub
 
     Private Function mymd5(str As String, Optional wei As bit = bit._32) As String
-        Dim md5Provider As New MD5CryptoServiceProvider()
         Dim bytes As Byte() = UTF8Encoding.UTF8.GetBytes(str)
         Return Md5Byte(bytes, wei)
     End Function
@@ -313,7 +310,7 @@ Public Class AutoUpdateHelper
             End While
             Return sBuilder.ToString()
         Catch ex As Exception
-            Return [String].Empty
+            Return String.Empty
         End Try
     End Function
 End Class

@@ -77,13 +77,13 @@ Module Module1
             If Order = "-r" Then
                 Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "重新启动软件", ToolTipIcon.Info)
                 System.Threading.Thread.Sleep(1000)
-                Dim StarInfo As New ProcessStartInfo()
+                Dim StartInfo As New ProcessStartInfo()
                 For Each ti In My.Computer.FileSystem.GetFiles( _
                     diec, _
                     FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
                     If Path.GetFileNameWithoutExtension(ti) = KillName Then
-                        StarInfo.FileName = ti
-                        Process.Start(StarInfo)
+                        StartInfo.FileName = ti
+                        Process.Start(StartInfo)
                         Exit For
                     End If
                 Next
