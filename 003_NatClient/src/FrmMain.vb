@@ -4,23 +4,11 @@ Imports Model
 Partial Public Class FrmMain
     Inherits Sunny.UI.UIForm
 
-    ''' <summary>
-    ''' Class-level Dim fields are Private to FrmMain and lack WithEvents, so no Handles clause can
-    ''' target them; any events from them must be hooked with AddHandler.
-    ''' </summary>
     Dim Nativehlp As NativeHelper
-    ''' <summary>
-    ''' Reference-type fields such as these lists start as Nothing and stay so until assigned, so
-    ''' they must be created before any Add or enumeration.
-    ''' </summary>
     Dim DataList As List(Of DataInfo)
     Dim P2Phlp As P2PHelper
     Dim _kefuurl As String
     Dim _recharurl As List(Of RecharInfo)
-    ''' <summary>
-    ''' Until assigned, this Date holds Date.MinValue (midnight, 1 January 0001), and the Integer
-    ''' below holds 0.
-    ''' </summary>
     Dim _outtime As Date
     Dim _outtimetip As Integer
     Dim RecharList As List(Of RecharInfo)

@@ -18,7 +18,7 @@ Public Class P2PHelper
     Private P2PSock As Socket
     Public Property FM As FrmMain
 
-    Private P2PListerSock As Socket
+    Private P2PListenSock As Socket
 
     Private LastP2PHeart As Date
 
@@ -37,14 +37,14 @@ Public Class P2PHelper
 #End Region
 
     Public Sub Listen(port As Integer)
-        P2PListerSock = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-        P2PListerSock.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
+        P2PListenSock = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        P2PListenSock.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         Dim point As New IPEndPoint(IPAddress.Any, port)
-        P2PListerSock.Bind(point)
-        P2PListerSock.Listen(50)
+        P2PListenSock.Bind(point)
+        P2PListenSock.Listen(50)
 
         Try
-            P2PListerSock.BeginAccept(AddressOf PeerAcceptCallback, P2PListerSock)
+            P2PListenSock.BeginAccept(AddressOf PeerAcceptCallback, P2PListenSock)
         Catch ex As Exception
             Log.Error(ex.ToString)
             Console.WriteLine(ex)
@@ -205,7 +205,7 @@ Public Class P2PHelper
 
     Private Sub P2PSendCallBack(ar As IAsyncResult)
         Try
-            Dim i As Integer = P2PSock.EndSend(ar)
+            P2PSock.EndSend(ar)
         Catch ex As Exception
             P2PSock.Close()
         End Try
@@ -305,7 +305,7 @@ Public Class P2PHelper
         RaiseEvent P2PConnectedChange(Me, v)
 
         Try
-            P2PListerSock.Close()
+            P2PListenSock.Close()
         Catch
 
         End Try

@@ -32,12 +32,11 @@ Public Class RealComManage
             ' event again. With zero bytes nothing is raised.
             Dim count As Integer = comPort.BytesToRead
             If count > 0 Then
-                ' The upper bound is count - 1, so 5 buffered bytes give a 5-byte array.
-                Dim sb As Byte() = New Byte((count - 1)) {}
+                Dim sb As Byte() = New Byte(count - 1) {}
                 comPort.Read(sb, 0, sb.Length)
                 ' SerialPort raises DataReceived on a worker thread. Windows Forms handlers must
                 ' marshal to the UI thread.
-                RaiseEvent Receive(Me, New ReceiveEventargs(0, MyBase.DeviceTp, 0, sb))
+                RaiseEvent Receive(Me, New ReceiveEventargs(0, MyBase.DeviceTp, Def.OrderTp.Data, sb))
             End If
         Catch ex As Exception
             Log.Error(ex.ToString)

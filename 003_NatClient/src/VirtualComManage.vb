@@ -92,11 +92,11 @@ Public Class VirtualComManage
         Try
             Dim count As Integer = comPort.BytesToRead
             If count > 0 Then
-                Dim sb As Byte() = New Byte((count - 1)) {}
+                Dim sb As Byte() = New Byte(count - 1) {}
                 ' Same rules as the real port: read only what is buffered now. The event runs on a
                 ' worker thread.
                 comPort.Read(sb, 0, sb.Length)
-                RaiseEvent Receive(Me, New ReceiveEventargs(0, MyBase.DeviceTp, 0, sb))
+                RaiseEvent Receive(Me, New ReceiveEventargs(0, MyBase.DeviceTp, Def.OrderTp.Data, sb))
             End If
         Catch ex As Exception
             Log.Error(ex.ToString)
