@@ -7,7 +7,6 @@ Imports Model
 Public Class UdpServerManage
     Inherits ManageBase
 
-    Dim buf(1023) As Byte
     Dim NS As NativeSocket
     Public Event Output(sender As Object, e As String)
     Public Event Receive(sender As Object, e As ReceiveEventargs)
